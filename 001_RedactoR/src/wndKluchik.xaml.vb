@@ -86,7 +86,7 @@ Public Class wndKluchik
                 danotvet(i) = tabl.Rows(i).Item(0).ToString 'пользовательский ответ на i-й вопрос
 
                 'определяем, как пользователь ответил на вопрос
-                Dim drw As Data.DataRowView
+                Dim drw As DataRowView
                 drw = mainFrm.bs.Item(i)
                 vopros(i) = drw.Item("vopros").ToString 'запоминаем вопрос и выводим его в частично пустой файл
                 usedTime(i) = tabl.Rows(i).Item(1).ToString 'затраченное пользователем время на ответ

@@ -15,12 +15,12 @@ Public Class wndSettings
             ' instead. The Try also absorbs the case where no main window or current row was
             ' found.
             If txtVremya.Text = "" Then _
-                CType(parentw.SettingsBs.Current, Data.DataRowView)("time") = "0"
+                CType(parentw.SettingsBs.Current, DataRowView)("time") = "0"
         Catch
         End Try
         Try
             If txtMinPoints.Text = "" Then _
-                CType(parentw.SettingsBs.Current, Data.DataRowView)("MinPoints") = "0"
+                CType(parentw.SettingsBs.Current, DataRowView)("MinPoints") = "0"
         Catch
         End Try
 
@@ -103,7 +103,7 @@ Public Class wndSettings
                 Dim mainWnd As MainWindow
                 mainWnd = w
                 Try
-                    Dim dw As DataRowView = CType(mainWnd.SettingsBs.Current, Data.DataRowView)
+                    Dim dw As DataRowView = CType(mainWnd.SettingsBs.Current, DataRowView)
                     ' The radio binding never writes back, so the chosen mode is stored here.
                     ' Checking "on test" stores timeOnQuestion = True.
                     If radioNaTest.IsChecked = True Then

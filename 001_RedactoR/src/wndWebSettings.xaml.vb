@@ -9,6 +9,15 @@ Partial Public Class wndWebSettings
         Me.DialogResult = True
     End Sub
 
+    Private Sub wndWebSettings_Loaded(sender As Object, e As RoutedEventArgs) Handles Me.Loaded
+        lblVkakomOkne.Content = My.Resources.transl.setOpenImages
+        lblVotdelnomOkne.Content = My.Resources.transl.setInNewWindow
+        lblVokneTesta.Content = My.Resources.transl.setInTestWindow
+        lblTipDisigna.Content = My.Resources.transl.setQuestionsDesign
+        lblClassicDgn.Content = My.Resources.transl.setClassic
+        lblRainbowDgn.Content = My.Resources.transl.setRainbow
+    End Sub
+
     Private Sub CloseWnd(sender As Object, e As RoutedEventArgs)
         Me.DialogResult = False
     End Sub
