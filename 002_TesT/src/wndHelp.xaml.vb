@@ -46,7 +46,7 @@ Public Class wndHelp
         Try
             ' Opens the link with the system's default handler rather than navigating inside this
             ' window.
-            Diagnostics.Process.Start(New ProcessStartInfo(e.Uri.AbsoluteUri))
+            Process.Start(New ProcessStartInfo(e.Uri.AbsoluteUri))
             e.Handled = True
         Catch
         End Try
