@@ -29,23 +29,14 @@ Public Class wndVideo
     End Sub
 
     Private Sub wndVideo_MouseDoubleClick(sender As Object, e As MouseButtonEventArgs) Handles Me.MouseDoubleClick
+        ' MainWindow owns this window and gets its open-video caption back.
+        DirectCast(Owner, MainWindow).btnOpenVideo.Content = My.Resources.LangTranslate.OpenVid
         Me.Close()
-        For Each win As Window In Application.Current.Windows
-            If win.GetType Is GetType(MainWindow) Then
-                DirectCast(win, MainWindow).btnOpenVideo.Content = My.Resources.LangTranslate.OpenVid
-                Exit For
-            End If
-        Next
     End Sub
 
     Private Sub wndVideo_PreviewKeyDown(sender As Object, e As KeyEventArgs) Handles Me.PreviewKeyDown
         If e.Key = Key.Space Or e.Key = Key.Enter Then
-            For Each win As Window In Application.Current.Windows
-                If win.GetType Is GetType(MainWindow) Then
-                    DirectCast(win, MainWindow).opmed()
-                    Exit For
-                End If
-            Next
+            DirectCast(Owner, MainWindow).opmed()
             e.Handled = True
         End If
     End Sub
