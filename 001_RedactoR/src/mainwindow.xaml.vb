@@ -235,6 +235,7 @@ exit2:
 
 
                 If wp1.DialogResult = Not (True) Then
+                    RenameColumnsBack()
                     Exit Sub
                 Else
 
@@ -828,6 +829,7 @@ exit2:
     Private Sub MainWindow_Loaded(ByVal sender As Object, ByVal e As RoutedEventArgs) Handles Me.Loaded
         If Not (chklc()) Then
             Me.Close()
+            Exit Sub
         End If
         Try
             sliderFontSize.Value = My.Settings.FontSize
@@ -902,14 +904,17 @@ exit2:
 
 
         Me.Activate()
+        getTranslation()
     End Sub
     '''''''''''''''''''''
     Private Sub btnSaveinText_Click(sender As Object, e As RoutedEventArgs) Handles btnSaveinText.Click
+        Try : bs.EndEdit() : Catch : End Try
         Dim svtc = New svText
         svtc.saveintext(ds)
     End Sub
     '''''''''''''''''''''
     Private Sub btnCreateWebText_Click(sender As Object, e As RoutedEventArgs) Handles btnCreateWebText.Click
+        Try : bs.EndEdit() : Catch : End Try
 
         If bs.Count = 0 Then Exit Sub
         If CurDir = "" Or CurDir Is Nothing Then
@@ -1131,6 +1136,7 @@ exit2:
     End Sub
 
     Private Sub openKluchik(sender As Object, e As RoutedEventArgs)
+        Try : bs.EndEdit() : Catch : End Try
         Dim b1 As Single
         Dim arBvozm(ds.Tables(0).Rows.Count - 1) As Single
         Dim internalCounter As Integer = 0

@@ -60,7 +60,7 @@ Public Class wndSettings
         If radioNaTest.IsChecked = False Then
             radioNaVopros.IsChecked = True
         End If
-
+        getTranslation()
     End Sub
 
     Private Sub wndSettings_MouseLeftButtonDown(ByVal sender As Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles Me.MouseLeftButtonDown
