@@ -5,7 +5,7 @@ Class Application
     Public Shared CommandLineArgs As String = ""
 
     Private Sub Application_Startup(sender As Object, e As System.Windows.StartupEventArgs) Handles Me.Startup
-        If e.Args.Length > 0 Then CommandLineArgs = e.Args(0)
+        If e.Args.Length > 0 Then CommandLineArgs = IO.Path.GetFullPath(e.Args(0))
     End Sub
 
 End Class

@@ -612,9 +612,9 @@ Partial Public Class MainWindow
                 Dim otvetil As Boolean = True
                 Dim currBall As Single = 0
                 For i = 0 To kodotveta.Length - 1
-                    If drV("right").ToString.IndexOf(kodotveta.Substring(i, 1)) < 0 Then otvetil = False
+                    If CurRight.ToString.IndexOf(kodotveta.Substring(i, 1)) < 0 Then otvetil = False
                 Next
-                If drV("right").ToString.Length <> kodotveta.Length Then otvetil = False
+                If CurRight.ToString.Length <> kodotveta.Length Then otvetil = False
                 If drV("right").ToString <> "" Then
                     If otvetil Then
                         vernOtvetov += 1
@@ -1218,7 +1218,7 @@ ra2.PreviewMouseDown, ra3.PreviewMouseDown, ra4.PreviewMouseDown, ra5.PreviewMou
             posled = konez
             progressTime.Maximum = danovr
             show0statistic()
-
+            ReDim rez(0 To vsego - 1), rezvr(0 To vsego - 1), ball(0 To vsego - 1)
             ReDim mixedQuestions(0 To vsego - 1)
             For i = 0 To vsego - 1
                 mixedQuestions(i) = i
