@@ -14,9 +14,13 @@ Public Class WebTestTests
     <Fact>
     Public Sub CreateWebTest_WritesEachQuestionIntoThePageScript()
         Dim ds = NewTestDataSet()
+        AddQuestion(ds, "vopros", "Removed question", "otvet1", "a", "right", "1")
         AddQuestion(ds, "vopros", "Is 2 < 3?" & vbCrLf & "Say ""yes""", "otvet1", "it's true", "otvet2", "no", "right", " -21 ")
         AddQuestion(ds, "vopros", "Capital of France", "ownAnswer", "Paris", "ownAnswer2", "paris", "description", "On the Seine")
         AddQuestion(ds, "vopros", "Watch the clip", "otvet1", "a", "videoaudio", "clip.avi", "right", "1")
+        ' A question deleted from a test read from an .mdb stays in Rows, marked Deleted.
+        ds.AcceptChanges()
+        ds.Tables("test").Rows(0).Delete()
 
         Dim html = CreatePage(ds, False, False)
 
@@ -36,6 +40,7 @@ Public Class WebTestTests
         ' A question with a media file is left out of the page.
         Assert.DoesNotContain("vopros[2]", html)
         Assert.DoesNotContain("Watch the clip", html)
+        Assert.DoesNotContain("Removed question", html)
         Assert.Contains(">Give me answer</button>", html)
     End Sub
 

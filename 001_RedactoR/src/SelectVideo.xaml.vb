@@ -21,6 +21,7 @@ Partial Public Class SelectVideo
     ''' </summary>
     Dim interval As New TimeSpan(20000)
     Private Sub SelectVideo_Closing(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
+        timer.Stop()
         Try
             My.Settings.Volume = sliderVolume.Value
             My.Settings.Save()

@@ -249,7 +249,7 @@ exit2:
                         End If
 
 
-                    Catch ex8 As OleDbException
+                    Catch ex8 As OleDbException When ex8.ErrorCode = -2147217843
                         If ex8.ErrorCode = -2147217843 Then
                             myConnection.Close()
                             myConnection.Dispose()
@@ -621,7 +621,7 @@ exit2:
     Private Sub txtVern_PreviewKeyDown(ByVal sender As Object, ByVal e As System.Windows.Input.KeyEventArgs) Handles txtVern.PreviewKeyDown
 
         Dim res As Boolean = False
-        If e.Key.ToString = "D0" And InStr("0", txtVern.Text) = -1 And Len(txtVern.Text) < 1 Then res = True
+        If e.Key.ToString = "D0" And InStr(txtVern.Text, "0") = 0 And Len(txtVern.Text) < 1 Then res = True
         Dim isz As Integer = 1
 
         Dim myTextBox As System.Windows.Controls.TextBox
@@ -1142,6 +1142,7 @@ exit2:
         Dim internalCounter As Integer = 0
         Dim arBmax As Single = 0
         For Each curRow As System.Data.DataRow In ds.Tables(0).Rows
+            If curRow.RowState = DataRowState.Deleted Then Continue For
             b1 = 0
             Dim vern As Long = 0
             Try : vern = curRow("right") : Catch : End Try

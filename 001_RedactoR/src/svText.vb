@@ -27,7 +27,7 @@ Public Class svText
             If path = Nothing Or path = "" Then
                 Return
             End If
-            Dim oFile As StreamWriter
+            Dim oFile As StreamWriter = Nothing
             Dim tbl As DataTable
             Try
                 ' Code page 65001 is UTF-8. False means an existing file is overwritten, not
@@ -36,6 +36,7 @@ Public Class svText
 
                 tbl = dss.Tables("test")
                 For Each row As DataRow In tbl.Rows
+                    If row.RowState = DataRowState.Deleted Then Continue For
                     ' A blank question writes no question line, but that row's answers are still
                     ' written.
                     If (row("vopros").ToString.Trim <> "") Then
@@ -105,6 +106,7 @@ Public Class svText
                 Next
 
             Catch ex As Exception
+                Try : oFile.Close() : Catch : End Try
                 MsgBox(My.Resources.transl.WriteFileError)
                 Return
             End Try
@@ -133,11 +135,12 @@ Public Class svText
             Return False
         End If
 
+        Dim oFile As StreamWriter = Nothing
         Try
             ' The False argument writes no byte-order mark. The meta tag below declares UTF-8
             ' instead.
             Dim utf8 As New System.Text.UTF8Encoding(False) 'не хочет записывать без BOM
-            Dim oFile As New StreamWriter(papka2, False, utf8)
+            oFile = New StreamWriter(papka2, False, utf8)
             oFile.WriteLine("<!DOCTYPE HTML PUBLIC ""-//W3C//DTD HTML 4.01 Transitional//EN"" ""http://www.w3.org/TR/html4/loose.dtd"">")
             oFile.WriteLine("<html><head><title>ТесТ</title>")
             oFile.WriteLine("<meta http-equiv=""Content-Type"" content=""text/html; charset=UTF-8"">")
@@ -240,9 +243,10 @@ Public Class svText
             oFile.WriteLine("checkAnswer2();}")
 
             Dim inc As Integer = 0
-            ' Rows with anything in "videoaudio" are left out of the page. inc grows only for rows
-            ' that are written, so the JavaScript indexes stay 0..n-1 with no holes.
+            ' Deleted rows and rows with anything in "videoaudio" are left out of the page. inc grows
+            ' only for rows that are written, so the JavaScript indexes stay 0..n-1 with no holes.
             For Each row As DataRow In tbl.Rows
+                If row.RowState = DataRowState.Deleted Then Continue For
                 Dim gotovstavitvpisok As Boolean = True
                 If (Len(row("videoaudio").ToString) > 0) Then
                     gotovstavitvpisok = False
@@ -525,7 +529,7 @@ Public Class svText
             oFile.WriteLine("pokazat();}}")
 
             ' When a description exists, checkAnswer shows it first and grading happens when the
-            ' alert closes. Otherwise it grades at once and schedules the next tick.
+            ' alert closes. Otherwise it grades at once and, with a time limit, schedules the next tick.
             oFile.WriteLine("function checkAnswer(){")
             oFile.WriteLine("if (sg==0) return;")
 
@@ -538,7 +542,7 @@ Public Class svText
             oFile.WriteLine("createCustomAlert(opisanie[ran]);")
             oFile.WriteLine("}else{")
             oFile.WriteLine("checkAnswer2();clearTimeout(tmr);")
-            oFile.WriteLine("if (sg==1){tmr=setTimeout('nextsecond()',1000);}")
+            If (vremya > 0) Then oFile.WriteLine("if (sg==1){tmr=setTimeout('nextsecond()',1000);}")
             oFile.WriteLine("}}")
 
             oFile.WriteLine("function checkAnswer2(){")
@@ -886,11 +890,13 @@ Public Class svText
 
             oFile.WriteLine("</body></html>")
 
-            ' Any exception, including failing to open papka2, returns False from the Catch below.
+            ' Any exception, including failing to open papka2, returns False from the Catch below,
+            ' which closes the file if it was opened.
             oFile.Close()
             dss.Dispose()
             Return True
         Catch
+            Try : oFile.Close() : Catch : End Try
             Return False
         End Try
 

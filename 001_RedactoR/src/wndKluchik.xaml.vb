@@ -49,7 +49,10 @@ Public Class wndKluchik
                 proverka()
             End If
         Catch
-
+            ' A file that cannot be read or graded leaves no results from an earlier file.
+            vernOtv.Text = "" : oshOtv.Text = "" : nabrBall.Text = "" : kolvoVoprosov.Text = "" : kolvoVoprosov2.Text = ""
+            selectSaveFile.Visibility = Windows.Visibility.Hidden
+            MsgBox(My.Resources.transl.fileOpenError, MsgBoxStyle.Exclamation, "RedactoR")
         End Try
     End Sub
 
@@ -275,7 +278,7 @@ Public Class wndKluchik
                 ws.WriteLine("")
             Next
         Catch ex As Exception
-
+            MsgBox(My.Resources.transl.WriteFileError)
         End Try
         ' Close runs even if writing failed, so whatever was written is flushed. If the file never
         ' opened, ws is Nothing and the error is swallowed.

@@ -175,11 +175,16 @@ Public Class wndSettings
             txtMinSec.Text = ""
             Exit Sub
         End If
-        ' The text must parse as an Integer, which the key and paste filters try to ensure.
+        ' The key and paste filters let only digits in. A number too big for an Integer leaves
+        ' the text blank.
         ' Example: 125 gives Floor(2.083) = 2 minutes and 125 Mod 60 = 5 seconds.
-        Dim minut As Integer = Math.Floor(CType(txtVremya.Text, Integer) / 60)
-        Dim sec As Integer = CType(txtVremya.Text, Integer) Mod 60
-        txtMinSec.Text = minut & " " & My.Resources.transl.min & " " & sec & " " & My.Resources.transl.sec
+        Try
+            Dim minut As Integer = Math.Floor(CType(txtVremya.Text, Integer) / 60)
+            Dim sec As Integer = CType(txtVremya.Text, Integer) Mod 60
+            txtMinSec.Text = minut & " " & My.Resources.transl.min & " " & sec & " " & My.Resources.transl.sec
+        Catch
+            txtMinSec.Text = ""
+        End Try
     End Sub
 
     ''' <summary>

@@ -129,7 +129,14 @@ namespace RedactoR.My
                         s_WindowBeingCreated = new Hashtable();
                     }
                     s_WindowBeingCreated.Add(typeof(T), null);
-                    return new T();
+                    try
+                    {
+                        return new T();
+                    }
+                    finally
+                    {
+                        s_WindowBeingCreated.Remove(typeof(T));
+                    }
                 }
                 else
                 {
