@@ -120,6 +120,8 @@ Partial Public Class MainWindow
             Exit Sub
         End Try
         If Not x Is Nothing Then
+            fullPassword = "00000000"
+            popitok = 0
             openTestFile(x(0))
         End If
 

@@ -68,9 +68,9 @@ Public Class wndIMG
     End Sub
 
     Private Sub wndIMG_PreviewMouseDown(sender As Object, e As MouseButtonEventArgs) Handles Me.PreviewMouseDown
-        ' Any button press starts a drag, since the borderless window has no title bar to move it
-        ' by.
-        Me.DragMove()
+        ' A left-button press starts a drag, since the borderless window has no title bar to move it
+        ' by. DragMove works only while the left button is held down.
+        If e.LeftButton = MouseButtonState.Pressed Then Me.DragMove()
     End Sub
 
     Private Sub wndIMG_SizeChanged(sender As Object, e As SizeChangedEventArgs) Handles Me.SizeChanged

@@ -42,6 +42,6 @@ Public Class wndVideo
     End Sub
 
     Private Sub wndVideo_PreviewMouseDown(sender As Object, e As MouseButtonEventArgs) Handles Me.PreviewMouseDown
-        Me.DragMove()
+        If e.LeftButton = MouseButtonState.Pressed Then Me.DragMove()
     End Sub
 End Class
