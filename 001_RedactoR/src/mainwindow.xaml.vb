@@ -250,13 +250,11 @@ exit2:
 
 
                     Catch ex8 As OleDbException When ex8.ErrorCode = -2147217843
-                        If ex8.ErrorCode = -2147217843 Then
-                            myConnection.Close()
-                            myConnection.Dispose()
-                            RenameColumnsBack()
-                            showMsg(My.Resources.transl.wrongPass)
-                            Exit Sub
-                        End If
+                        myConnection.Close()
+                        myConnection.Dispose()
+                        RenameColumnsBack()
+                        showMsg(My.Resources.transl.wrongPass)
+                        Exit Sub
 
                     Catch
                         RenameColumnsBack()
