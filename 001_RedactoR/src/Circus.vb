@@ -8,7 +8,7 @@ Imports System.IO
 Namespace RedactoR
 Public Class BallRule
     Inherits ValidationRule
-    Public Overrides Function Validate(value As [Object], cultureInfo As CultureInfo) As ValidationResult
+    Public Overrides Function Validate(value As Object, cultureInfo As CultureInfo) As ValidationResult
         If value.ToString = "" Then Return New ValidationResult(False, My.Resources.transl.ZeroBall)
         Return New ValidationResult(True, Nothing)
     End Function

@@ -281,7 +281,7 @@ exit2:
         End Try
 
 
-        tables = myConnection.GetOleDbSchemaTable(Data.OleDb.OleDbSchemaGuid.Tables, New [Object]() {Nothing, Nothing, Nothing, "table"})
+        tables = myConnection.GetOleDbSchemaTable(Data.OleDb.OleDbSchemaGuid.Tables, New Object() {Nothing, Nothing, Nothing, "table"})
         IsTestTableExists = False
         For RowCounter = 0 To tables.Rows.Count - 1
 

@@ -27,11 +27,11 @@ Public Class wndSetPassword
     ''' <summary>
     ''' True only when every character is a letter, a digit or backspace; an empty string passes.
     ''' </summary>
-    Private Function IsTextAllowed2(ByVal [text] As String) As Boolean
+    Private Function IsTextAllowed2(ByVal text As String) As Boolean
 
         Dim retval As Boolean = True
         Dim Number As Integer = 0
-        For Each character As Char In [text]
+        For Each character As Char In text
 
             If Char.IsLetter(character) = True Or character = ChrW(System.Windows.Forms.Keys.Back) Or IsNumeric(character) = True Then
                 retval = True
@@ -50,8 +50,8 @@ Public Class wndSetPassword
 
     Private Sub pwdPastingHandler(sender As Object, e As DataObjectPastingEventArgs)
         If (e.DataObject.GetDataPresent(GetType(System.String))) Then
-            Dim [text] As String = DirectCast(e.DataObject.GetData(GetType(System.String)), System.String)
-            If Not IsTextAllowed2([text]) Then
+            Dim text As String = DirectCast(e.DataObject.GetData(GetType(System.String)), System.String)
+            If Not IsTextAllowed2(text) Then
                 e.CancelCommand()
             End If
         Else

@@ -900,15 +900,15 @@ ra2.PreviewMouseDown, ra3.PreviewMouseDown, ra4.PreviewMouseDown, ra5.PreviewMou
     Private Sub hideIMGHint(ByVal sender As System.Object, ByVal e As System.Windows.Input.MouseEventArgs)
         hintpopup.IsOpen = False    'ShowRight
     End Sub
-    Public Shared Function Decrypt(encryptedString As [String], password As [String]) As [String]
-        Dim decryptedString As [String] = [String].Empty
+    Public Shared Function Decrypt(encryptedString As String, password As String) As String
+        Dim decryptedString As String = String.Empty
         Dim encryptedStream As Byte() = Convert.FromBase64String(encryptedString)
         Dim salt As Byte() = Encoding.UTF8.GetBytes(password)
         Using aesAlg As New AesManaged()
             Dim key As New Rfc2898DeriveBytes(password, salt)
             aesAlg.BlockSize = aesAlg.LegalBlockSizes(0).MaxSize
             aesAlg.KeySize = aesAlg.LegalKeySizes(0).MaxSize
-            aesAlg.Key = key.GetBytes(CInt(aesAlg.[KeySize] / 8.0))
+            aesAlg.Key = key.GetBytes(CInt(aesAlg.KeySize / 8.0))
             aesAlg.IV = key.GetBytes(CInt(aesAlg.BlockSize / 8.0))
             Using decryptor As ICryptoTransform = aesAlg.CreateDecryptor()
                 Using msDecrypt As New MemoryStream()
@@ -926,15 +926,15 @@ ra2.PreviewMouseDown, ra3.PreviewMouseDown, ra4.PreviewMouseDown, ra5.PreviewMou
     End Function
 
 
-    Public Shared Function Decrypt8(encryptedString As [String], password As [String]) As [String]
-        Dim decryptedString As [String] = [String].Empty
+    Public Shared Function Decrypt8(encryptedString As String, password As String) As String
+        Dim decryptedString As String = String.Empty
         Dim encryptedStream As Byte() = Convert.FromBase64String(encryptedString)
         Dim salt As Byte() = Encoding.UTF8.GetBytes(password)
         Using aesAlg As New AesManaged()
             Dim key As New Rfc2898DeriveBytes(password, salt)
             aesAlg.BlockSize = aesAlg.LegalBlockSizes(0).MaxSize
             aesAlg.KeySize = aesAlg.LegalKeySizes(0).MaxSize
-            aesAlg.Key = key.GetBytes(CInt(aesAlg.[KeySize] / 8.0))
+            aesAlg.Key = key.GetBytes(CInt(aesAlg.KeySize / 8.0))
             key.Reset()
             aesAlg.IV = key.GetBytes(CInt(aesAlg.BlockSize / 8.0))
             Using decryptor As ICryptoTransform = aesAlg.CreateDecryptor()
