@@ -222,7 +222,7 @@ Partial Public Class MainWindow
         Try
 
 
-            Dim wndSet As New TesT.wndWebSettings
+            Dim wndSet As New TesT.wndSettings
             wndSet.Owner = Me
             wndSet.chkShowVern = ShowVernie
             wndSet.chkSaveInFile = SaveOtvety

@@ -4,7 +4,7 @@ Imports System.Globalization
 Imports System.Windows
 
 
-Partial Public Class wndWebSettings
+Partial Public Class wndSettings
     Inherits System.Windows.Window
 
 
@@ -13,48 +13,48 @@ Partial Public Class wndWebSettings
     ''' </summary>
     Public Property chkShowVern As Boolean
         Get
-            Return GetValue(IsCheckBoxCheckedProperty)
+            Return GetValue(chkShowVernProperty)
         End Get
         Set(ByVal value As Boolean)
-            SetValue(IsCheckBoxCheckedProperty, value)
+            SetValue(chkShowVernProperty, value)
         End Set
     End Property
     ' зависимое свойство, хранит состояние чекбокса
-    Public Shared Property IsCheckBoxCheckedProperty As DependencyProperty = _
+    Public Shared Property chkShowVernProperty As DependencyProperty = _
         DependencyProperty.Register("chkShowVern", _
         GetType(Boolean), _
-        GetType(wndWebSettings),
+        GetType(wndSettings),
                                     Nothing)
 
 
     Public Property chkPoradok As Boolean
         Get
-            Return GetValue(IsCheckBoxCheckedProperty2)
+            Return GetValue(chkPoradokProperty)
         End Get
         Set(ByVal value As Boolean)
-            SetValue(IsCheckBoxCheckedProperty2, value)
+            SetValue(chkPoradokProperty, value)
         End Set
     End Property
     ' зависимое свойство, хранит состояние чекбокса
-    Public Shared Property IsCheckBoxCheckedProperty2 As DependencyProperty = _
+    Public Shared Property chkPoradokProperty As DependencyProperty = _
         DependencyProperty.Register("chkPoradok", _
         GetType(Boolean), _
-        GetType(wndWebSettings),
+        GetType(wndSettings),
                                     Nothing)
 
     Public Property chkSaveInFile As Boolean
         Get
-            Return GetValue(IsCheckBoxCheckedProperty3)
+            Return GetValue(chkSaveInFileProperty)
         End Get
         Set(ByVal value As Boolean)
-            SetValue(IsCheckBoxCheckedProperty3, value)
+            SetValue(chkSaveInFileProperty, value)
         End Set
     End Property
     ' зависимое свойство, хранит состояние чекбокса
-    Public Shared Property IsCheckBoxCheckedProperty3 As DependencyProperty = _
+    Public Shared Property chkSaveInFileProperty As DependencyProperty = _
         DependencyProperty.Register("chkSaveInFile", _
         GetType(Boolean), _
-        GetType(wndWebSettings),
+        GetType(wndSettings),
                                     Nothing)
 
     ''' <summary>
@@ -62,7 +62,7 @@ Partial Public Class wndWebSettings
     ''' also used when no radio button is checked. Any error while saving is ignored, so the window
     ''' still closes.
     ''' </summary>
-    Private Sub wndWebSettings_Closing(sender As Object, e As CancelEventArgs) Handles Me.Closing
+    Private Sub wndSettings_Closing(sender As Object, e As CancelEventArgs) Handles Me.Closing
         Try
             If (radioSmall.IsChecked = True) Then
                 My.Settings.MediaSize = 275
@@ -84,7 +84,7 @@ Partial Public Class wndWebSettings
 
     End Sub
 
-    Private Sub wndWebSettings_Loaded(sender As Object, e As RoutedEventArgs) Handles Me.Loaded
+    Private Sub wndSettings_Loaded(sender As Object, e As RoutedEventArgs) Handles Me.Loaded
         ' Shows the current UI culture's two-letter code in upper case, so "ru-RU" gives "RU".
         If Thread.CurrentThread.CurrentUICulture.ToString().Substring(0, 2).ToUpper() = "EN" Then
             NextLang.Text = "EN"
@@ -98,7 +98,7 @@ Partial Public Class wndWebSettings
         ' Labels are filled before the DataContext is set.
         translationIT()
         ' The window is its own DataContext, so the check box bindings resolve to the dependency
-        ' properties below.
+        ' properties above.
         Me.DataContext = Me
     End Sub
 
@@ -114,7 +114,7 @@ Partial Public Class wndWebSettings
         radioLarge.Content = My.Resources.LangTranslate.Large
         SettingsText1.Text = My.Resources.LangTranslate.SettingsText1
     End Sub
-    Private Sub wndWebSettings_MouseLeftButtonDown(sender As Object, e As System.Windows.Input.MouseButtonEventArgs) Handles Me.MouseLeftButtonDown
+    Private Sub wndSettings_MouseLeftButtonDown(sender As Object, e As System.Windows.Input.MouseButtonEventArgs) Handles Me.MouseLeftButtonDown
         ' The window has no title bar, so it is moved by dragging anywhere with the left button.
         DragMove()
     End Sub
