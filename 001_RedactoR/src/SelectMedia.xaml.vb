@@ -16,8 +16,6 @@ Partial Public Class SelectMedia
 
         If curdir.Trim <> "" Then
             If curdir.Length = 2 And curdir.Substring(1, 1) = ":" Then curdir += "\"
-            Dim di As New DirectoryInfo(curdir)
-            Dim subdirs = Directory.GetDirectories(curdir)
             Dim stackpanel As New DockPanel
             Dim image As New Image
             image.Source = New BitmapImage(New Uri("pack://application:,,,/folder2.png"))

@@ -29,7 +29,7 @@ Partial Public Class SelectVideo
         End Try
     End Sub
 
-    Private Sub SelectMedia_Loaded(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles Me.Loaded
+    Private Sub SelectVideo_Loaded(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles Me.Loaded
         Try
             sliderVolume.Value = My.Settings.Volume
             TreeView1.Items.Clear()
@@ -41,10 +41,6 @@ Partial Public Class SelectVideo
             If curdir.Length = 2 And curdir.Substring(1, 1) = ":" Then
                 curdir &= "\"
             End If
-            Dim di As IO.DirectoryInfo
-            di = New IO.DirectoryInfo(curdir)
-            Dim files As String()
-            files = IO.Directory.GetDirectories(curdir)
             Dim foldcaption = New DockPanel()
 
             Dim fim As New Image()

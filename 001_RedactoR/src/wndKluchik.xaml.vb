@@ -163,11 +163,7 @@ Public Class wndKluchik
                                             ' The point is awarded only if the answer's absolute
                                             ' integer value prints back identically.
                                             If (danotvet(i).Length > 1) Then
-                                                Dim iii As Integer
-                                                Dim sss As String
-                                                iii = Math.Abs(CInt(danotvet(i)))
-                                                sss = iii.ToString
-                                                If (sss = danotvet(i)) Then bb = drw.Item("point").ToString
+                                                If (Math.Abs(CInt(danotvet(i))).ToString = danotvet(i)) Then bb = drw.Item("point").ToString
                                             Else
                                                 bb = drw.Item("point" & danotvet(i).Substring(1, 1)).ToString
                                             End If

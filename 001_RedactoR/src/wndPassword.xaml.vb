@@ -31,12 +31,10 @@ Public Class wndPassword
     ''' Empty text passes. Char.IsLetter also accepts non-Latin letters.
     ''' </summary>
     Private Function IsTextAllowed2(ByVal text As String) As Boolean
-        Dim count As Integer = 0
         For Each ch As Char In text.ToCharArray
             If Not (Char.IsLetter(ch) Or ch = ChrW(8) Or IsNumeric(ch)) Then
                 Return False
             End If
-            count = count + 1
         Next
         Return True
     End Function
@@ -54,7 +52,6 @@ Public Class wndPassword
     End Sub
 
     Private Sub pwdPreviewTextInputHandler(ByVal sender As Object, ByVal e As TextCompositionEventArgs)
-        Dim pwd As PasswordBox = CType(sender, PasswordBox)
         For Each ch As Char In e.Text.ToCharArray
             If Not (Char.IsLetter(ch) Or ch = ChrW(8) Or IsNumeric(ch)) Then
                 ' One bad character blocks the whole input, not just that character.

@@ -30,12 +30,10 @@ Public Class wndSetPassword
     Private Function IsTextAllowed2(ByVal text As String) As Boolean
 
         Dim retval As Boolean = True
-        Dim Number As Integer = 0
         For Each character As Char In text
 
             If Char.IsLetter(character) = True Or character = ChrW(System.Windows.Forms.Keys.Back) Or IsNumeric(character) = True Then
                 retval = True
-                Number += 1
 
             Else
                 retval = False
@@ -61,7 +59,6 @@ Public Class wndSetPassword
     End Sub
 
     Private Sub pwdPreviewTextInputHandler(sender As Object, e As TextCompositionEventArgs)
-        Dim tb As TextBox = DirectCast(sender, TextBox)
         For Each character As Char In e.Text
             If Char.IsLetter(character) = True Or character = ChrW(System.Windows.Forms.Keys.Back) Or IsNumeric(character) = True Then
             Else

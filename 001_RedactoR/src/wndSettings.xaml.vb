@@ -116,12 +116,6 @@ Public Class wndSettings
                 End Try
             End If
         Next
-        Try
-
-
-        Catch
-
-        End Try
         Me.Close()
     End Sub
 
@@ -205,7 +199,6 @@ Public Class wndSettings
     ''' Any non-digit character rejects the text. An empty string is allowed.
     ''' </summary>
     Private Function IsTextAllowed(ByVal text As String) As Boolean
-        Dim k As Integer = 0
         For Each zn As Char In text.ToCharArray
             If IsNumeric(zn) Then
                 If text.IndexOf("-") <> -1 Then
@@ -217,7 +210,6 @@ Public Class wndSettings
             Else
                 Return False
             End If
-            k = k + 1
         Next
         Return True
     End Function
