@@ -36,7 +36,6 @@ Partial Public Class MainWindow
     Private testURI As String
     Private testPass As String = "" 'Пароль теста
     Private TestGoesFirstTime As Boolean = False 'Тест запущен первый раз
-    Private bindme() As System.Windows.Data.Binding
     Private fullPassword As String = "00000000" 'Полный пароль
     Private popitok As Integer = 0 'Попытки ввода пароля
     Private Tmr As New System.Timers.Timer
@@ -495,10 +494,7 @@ Partial Public Class MainWindow
                 Or txtSvoiOtvet.Text.Trim.ToUpper = drV("ownAnswer4").ToString.Trim.ToUpper) Then
             vernOtvetov += 1
             Try
-                Dim x As Single = CType(drV("point").ToString, Single)
-
-
-                ball(CurPos) = x
+                ball(CurPos) = CType(drV("point").ToString, Single)
             Catch ef As Exception
 
                 ball(CurPos) = 0
@@ -590,8 +586,7 @@ Partial Public Class MainWindow
                     Dim ballone As Single = 0
 
                     If kodotveta.Length > 1 Then
-                        Dim lCurRight As Long = Math.Abs(CurRight)
-                        If lCurRight.ToString = kodotveta Then
+                        If Math.Abs(CurRight).ToString = kodotveta Then
                             ballone = CType(drV("point").ToString, Single)
                         End If
                     Else
@@ -735,7 +730,7 @@ Partial Public Class MainWindow
             Dim AllRight As Boolean = True
             For Each row As DataRow In ds.Tables(0).Rows
                 Try
-                    If row("right").ToString <> "" Or row("right").ToString <> "" Then
+                    If row("right").ToString <> "" Then
                         AllRight = False
                         Exit For
                     End If
@@ -1051,7 +1046,7 @@ ra2.PreviewMouseDown, ra3.PreviewMouseDown, ra4.PreviewMouseDown, ra5.PreviewMou
     End Sub
 
     Private Sub btnOpenVideo_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles btnOpenVideo.Click
-        Dim winIMG As wndVideo
+        Dim winVideo As wndVideo
         For Each winHelp As System.Windows.Window In Application.Current.Windows
             If winHelp.GetType Is GetType(wndVideo) Then
                 winHelp.Close()
@@ -1059,22 +1054,22 @@ ra2.PreviewMouseDown, ra3.PreviewMouseDown, ra4.PreviewMouseDown, ra5.PreviewMou
                 Exit Sub
             End If
         Next
-        Dim picName As String
-        picName = CType(testView.CurrentItem, DataRowView)("videoaudio").ToString
-        Dim info As FileInfo = New FileInfo(CurDir & "\" & picName)
+        Dim videoName As String
+        videoName = CType(testView.CurrentItem, DataRowView)("videoaudio").ToString
+        Dim info As FileInfo = New FileInfo(CurDir & "\" & videoName)
         If info.Exists Then
             Try
-                winIMG = New wndVideo
-                winIMG.Owner = Me
-                winIMG.videourl = CurDir & "\" & picName
-                winIMG.WindowStartupLocation = System.Windows.WindowStartupLocation.Manual
+                winVideo = New wndVideo
+                winVideo.Owner = Me
+                winVideo.videourl = CurDir & "\" & videoName
+                winVideo.WindowStartupLocation = System.Windows.WindowStartupLocation.Manual
                 Try
-                    winIMG.Left = My.Settings.posXvideo
-                    winIMG.Top = My.Settings.posYvideo
+                    winVideo.Left = My.Settings.posXvideo
+                    winVideo.Top = My.Settings.posYvideo
                 Catch ef As Exception
 
                 End Try
-                winIMG.Show()
+                winVideo.Show()
                 btnOpenVideo.Content = My.Resources.LangTranslate.CloseVid
             Catch
 
@@ -1302,7 +1297,6 @@ ra2.PreviewMouseDown, ra3.PreviewMouseDown, ra4.PreviewMouseDown, ra5.PreviewMou
             koneztesta()
             Exit Sub
         End If
-        Dim drV As DataRowView = testView.CurrentItem
         Try
             For Each winHelp As System.Windows.Window In Application.Current.Windows
                 If winHelp.GetType Is GetType(wndIMG) Or winHelp.GetType Is GetType(wndVideo) Then
@@ -1357,12 +1351,8 @@ ra2.PreviewMouseDown, ra3.PreviewMouseDown, ra4.PreviewMouseDown, ra5.PreviewMou
                             Dim passwordWnd As New wndPassword
                             passwordWnd.Title = My.Resources.LangTranslate.wndPasswordTitle
                             passwordWnd.Owner = Me
-                            Dim pass As Boolean? = False
-
-                            pass = passwordWnd.ShowDialog
-                            If pass = False Then Exit Sub
-                            Dim passwordgiven As String = ""
-                            passwordgiven = passwordWnd.txtPassword.Password.ToString
+                            If passwordWnd.ShowDialog = False Then Exit Sub
+                            Dim passwordgiven As String = passwordWnd.txtPassword.Password
 
 
                             If passwordgiven.Trim = "" Then
