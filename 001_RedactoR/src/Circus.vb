@@ -91,15 +91,13 @@ Public Class CSettings
     End Function 'Decrypt
 End Class
 
-    Public Class nbc
+    Public Class NullBooleanConverter
         Implements IValueConverter
         Public Function Convert(value As Object, targetType As Type, parameter As Object, culture As CultureInfo) As Object Implements IValueConverter.Convert
-            Dim param As Boolean = Boolean.Parse(parameter.ToString())
             If IsDBNull(value) Then Return False
             Return CBool(value)
         End Function
         Public Function ConvertBack(value As Object, targetType As Type, parameter As Object, culture As CultureInfo) As Object Implements IValueConverter.ConvertBack
-            Dim param As Boolean = Boolean.Parse(parameter.ToString())
             Return CBool(value)
         End Function
     End Class
