@@ -421,11 +421,11 @@ exit2:
         btnMoreOwn.IsEnabled = False
         thePopup.IsOpen = False
         Dim i As Integer = 1
-        Dim fff As System.Windows.Controls.Label
+        Dim myLabel As System.Windows.Controls.Label
         Do
-            fff = DirectCast(Me.mainDockPanel.FindName("Ransw" & i.ToString), System.Windows.Controls.Label)
-            fff.Background = Brushes.Transparent
-            fff.Content = ""
+            myLabel = DirectCast(Me.mainDockPanel.FindName("Ransw" & i.ToString), System.Windows.Controls.Label)
+            myLabel.Background = Brushes.Transparent
+            myLabel.Content = ""
             i += 1
         Loop While i < 8
 
@@ -457,10 +457,10 @@ exit2:
                     Try
                         Dim imgBrush As New ImageBrush()
                         imgBrush.ImageSource = New BitmapImage(New Uri("pack://application:,,,/bgstar.png"))
-                        Dim fff2 As System.Windows.Controls.Label
-                        fff2 = DirectCast(Me.mainDockPanel.FindName("Ransw" & Mid(txtVern.Text, ib2 + 1, 1).ToString), System.Windows.Controls.Label)
-                        fff2.Background = imgBrush
-                        fff2.Content = ib2.ToString()
+                        Dim starLabel As System.Windows.Controls.Label
+                        starLabel = DirectCast(Me.mainDockPanel.FindName("Ransw" & Mid(txtVern.Text, ib2 + 1, 1)), System.Windows.Controls.Label)
+                        starLabel.Background = imgBrush
+                        starLabel.Content = ib2.ToString()
                     Catch
 
                     End Try
@@ -478,10 +478,10 @@ exit2:
                 Do
                     Dim imgBrush As New ImageBrush()
                     imgBrush.ImageSource = New BitmapImage(New Uri("pack://application:,,,/bgstar.png"))
-                    Dim fff2 As System.Windows.Controls.Label
-                    fff2 = DirectCast(Me.mainDockPanel.FindName("Ransw" & Mid(txtVern.Text, ib2, 1).ToString), System.Windows.Controls.Label)
-                    fff2.Background = imgBrush
-                    fff2.Content = ""
+                    Dim starLabel As System.Windows.Controls.Label
+                    starLabel = DirectCast(Me.mainDockPanel.FindName("Ransw" & Mid(txtVern.Text, ib2, 1)), System.Windows.Controls.Label)
+                    starLabel.Background = imgBrush
+                    starLabel.Content = ""
                     ib2 += 1
                 Loop While ib2 <= Len(txtVern.Text)
 

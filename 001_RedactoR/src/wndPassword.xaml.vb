@@ -30,7 +30,7 @@ Public Class wndPassword
     ''' <summary>
     ''' Empty text passes. Char.IsLetter also accepts non-Latin letters.
     ''' </summary>
-    Private Function IsTextAllowed2(ByVal text As String) As Boolean
+    Private Function IsTextAllowed(ByVal text As String) As Boolean
         For Each ch As Char In text.ToCharArray
             If Not (Char.IsLetter(ch) Or ch = ChrW(8) Or IsNumeric(ch)) Then
                 Return False
@@ -43,7 +43,7 @@ Public Class wndPassword
         ' Anything that is not plain text is refused, so no other format can reach the box.
         If e.DataObject.GetDataPresent(GetType(String)) Then
             Dim text As String = CStr(e.DataObject.GetData(GetType(String)))
-            If Not IsTextAllowed2(text) Then
+            If Not IsTextAllowed(text) Then
                 e.CancelCommand()
             End If
         Else

@@ -27,7 +27,7 @@ Public Class wndSetPassword
     ''' <summary>
     ''' True only when every character is a letter, a digit or backspace; an empty string passes.
     ''' </summary>
-    Private Function IsTextAllowed2(ByVal text As String) As Boolean
+    Private Function IsTextAllowed(ByVal text As String) As Boolean
 
         Dim retval As Boolean = True
         For Each character As Char In text
@@ -49,7 +49,7 @@ Public Class wndSetPassword
     Private Sub pwdPastingHandler(sender As Object, e As DataObjectPastingEventArgs)
         If (e.DataObject.GetDataPresent(GetType(System.String))) Then
             Dim text As String = DirectCast(e.DataObject.GetData(GetType(System.String)), System.String)
-            If Not IsTextAllowed2(text) Then
+            If Not IsTextAllowed(text) Then
                 e.CancelCommand()
             End If
         Else
