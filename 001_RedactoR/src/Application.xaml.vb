@@ -5,7 +5,7 @@ Class Application
 
     Private Sub Application_DispatcherUnhandledException(sender As Object, e As System.Windows.Threading.DispatcherUnhandledExceptionEventArgs) Handles Me.DispatcherUnhandledException
         ' Handled stays false, so after the message the exception still ends the application.
-        MsgBox(sender.ToString + vbNewLine + e.Exception.Message.ToString + My.Resources.transl.UnhandledError)
+        MsgBox(sender.ToString + vbNewLine + e.Exception.Message + My.Resources.transl.UnhandledError)
 
     End Sub
 

@@ -117,8 +117,7 @@ Partial Public Class SelectMedia
         Try
             Dim di As New DirectoryInfo(seldi)
             For Each fi1 In di.GetFiles(ras)
-                Dim fi As String = fi1.Name.ToString
-                lvFiles.Items.Add(fi)
+                lvFiles.Items.Add(fi1.Name)
             Next
         Catch
         End Try

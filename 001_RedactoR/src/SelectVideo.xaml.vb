@@ -167,8 +167,7 @@ Partial Public Class SelectVideo
             Dim di As New IO.DirectoryInfo(seldi)
             Dim filearray As IO.FileInfo() = di.GetFiles(ras)
             For i As Integer = 0 To filearray.Length - 1
-                Dim str As String = filearray(i).Name.ToString
-                lvFiles.Items.Add(str)
+                lvFiles.Items.Add(filearray(i).Name)
             Next
         Catch
 

@@ -239,7 +239,7 @@ exit2:
                     Exit Sub
                 Else
 
-                    fullPassword = wp1.txtPassword.Password.ToString
+                    fullPassword = wp1.txtPassword.Password
                     csb("Jet OLEDB:Database Password") = fullPassword
                     testString = csb.ConnectionString
                     Try
@@ -648,12 +648,12 @@ exit2:
         If txtPolzOtvet.Text.Length > 0 Then Exit Sub
         Dim rada As System.Windows.Controls.Grid
         rada = DirectCast(sender, System.Windows.Controls.Grid)
-        Dim rdd As String = rada.Name.ToString.Substring(2, 1)
+        Dim rdd As String = rada.Name.Substring(2, 1)
         If DirectCast(rada.Children(0), System.Windows.Controls.Label).Background Is Brushes.Transparent Then
             If txtVern.IsEnabled Then
                 If Len(txtVern.Text) < 8 And txtVern.Text.IndexOf("-"c) = -1 Or Len(txtVern.Text) < 9 And txtVern.Text.IndexOf("-"c) = 0 Then
                     Dim myTextBox As System.Windows.Controls.TextBox
-                    myTextBox = DirectCast(Me.mainDockPanel.FindName("answ" & rdd.ToString), System.Windows.Controls.TextBox)
+                    myTextBox = DirectCast(Me.mainDockPanel.FindName("answ" & rdd), System.Windows.Controls.TextBox)
 
 
                     If Not (txtVern.Text.IndexOf(CChar(rdd)) <> -1) And Len(myTextBox.Text) > 0 Then
@@ -740,7 +740,7 @@ exit2:
         Dim tbTemp As System.Windows.Controls.TextBox
         tbTemp = DirectCast(sender, System.Windows.Controls.TextBox)
         If tbTemp.Text = "" Then
-            Dim kop As String = tbTemp.Name.ToString.Substring(4, 1)
+            Dim kop As String = tbTemp.Name.Substring(4, 1)
             txtVern.Text = Replace(txtVern.Text, kop, "", 1, -1, vbBinaryCompare)
         End If
         hideShowTextBoxes()
@@ -838,13 +838,13 @@ exit2:
         Dim arColsNames() As String = {"point1", "point2", "point3", "point4", "point5", "point6", "point7", "point"}
         For i As Integer = 0 To UBound(arColsNames)
 
-            Dim col As New DataColumn(arColsNames(i).ToString, System.Type.GetType("System.Single"))
+            Dim col As New DataColumn(arColsNames(i), System.Type.GetType("System.Single"))
             dt.Columns.Add(col)
         Next
         Dim arColsNames3() As String = {"vopros", "otvet2", "otvet3", "otvet4", "otvet5", "otvet6", "otvet7", "otvet1", "photo", "ownAnswer", "videoaudio", "right", "description", "ownAnswer2", "ownAnswer3", "ownAnswer4"}
         For i As Integer = 0 To UBound(arColsNames3)
 
-            Dim col As New DataColumn(arColsNames3(i).ToString, System.Type.GetType("System.String"))
+            Dim col As New DataColumn(arColsNames3(i), System.Type.GetType("System.String"))
             dt.Columns.Add(col)
         Next
         Me.ds.Clear()

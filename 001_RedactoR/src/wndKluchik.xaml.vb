@@ -202,7 +202,7 @@ Public Class wndKluchik
                                 Dim bb As Single = 0
                                 For k = 0 To danotvet(i).Length - 1
                                     Try
-                                        bb = drw.Item("point" & danotvet(i).Substring(k, 1).ToString).ToString
+                                        bb = drw.Item("point" & danotvet(i).Substring(k, 1)).ToString
                                         ball(i) = ball(i) + bb
                                     Catch ex As Exception
 
@@ -265,9 +265,9 @@ Public Class wndKluchik
                 ws.WriteLine(My.Resources.transl.maxPoint & " " & maxvozmB(i).ToString)
 
                 ' The no-limit marker writes no time line at all.
-                If usedTime(i).ToString.Trim = "-=TimeIsOver=-" Then
+                If usedTime(i).Trim = "-=TimeIsOver=-" Then
                     ws.WriteLine(My.Resources.transl.TakedTimeIsOver)
-                ElseIf usedTime(i).ToString.Trim = "-=NoTimeLimit=-" Then
+                ElseIf usedTime(i).Trim = "-=NoTimeLimit=-" Then
                 Else
                     ws.WriteLine(My.Resources.transl.TakedTime & " " & usedTime(i))
                 End If

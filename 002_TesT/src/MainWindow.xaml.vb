@@ -549,7 +549,7 @@ Partial Public Class MainWindow
                 Dim CurBall As Single = 0
                 For i = 0 To kodotveta.Length - 1
                     Try
-                        CurBall = CType(drV("point" & kodotveta.Substring(i, 1).ToString).ToString, Single)
+                        CurBall = CType(drV("point" & kodotveta.Substring(i, 1)).ToString, Single)
 
                         ball(CurPos) = ball(CurPos) + CurBall
 
@@ -622,7 +622,7 @@ Partial Public Class MainWindow
                 For i = 0 To kodotveta.Length - 1
                     Try
 
-                        currBall = CType(drV("point" & kodotveta.Substring(i, 1).ToString).ToString, Single)
+                        currBall = CType(drV("point" & kodotveta.Substring(i, 1)).ToString, Single)
 
                         ball(CurPos) = ball(CurPos) + currBall
 
@@ -686,7 +686,7 @@ Partial Public Class MainWindow
                         myImageBrush.ImageSource = _
                         New BitmapImage _
                     (New Uri("pack://application:,,,/bgstar.png"))
-                        Dim lbl As Label = CType(mainDockPanel.FindName("Ransw" & Mid(kodotveta, i, 1).ToString), Label)
+                        Dim lbl As Label = CType(mainDockPanel.FindName("Ransw" & Mid(kodotveta, i, 1)), Label)
                         lbl.Background = myImageBrush
                         lbl.Content = i.ToString
                     Catch
@@ -758,7 +758,7 @@ Partial Public Class MainWindow
                         For j = 0 To UBound(rez)
                             xmlWriter1.WriteStartElement("Question")
                             If Not rez(j) Is Nothing Then
-                                xmlWriter1.WriteElementString("Answer", rez(j).ToString)
+                                xmlWriter1.WriteElementString("Answer", rez(j))
                             Else
                                 xmlWriter1.WriteElementString("Answer", "")
                             End If
@@ -766,7 +766,7 @@ Partial Public Class MainWindow
                                 xmlWriter1.WriteElementString("Time", "-=NoTimeLimit=-")
                             Else
                                 If Not rezvr(j) Is Nothing Then
-                                    xmlWriter1.WriteElementString("Time", rezvr(j).ToString)
+                                    xmlWriter1.WriteElementString("Time", rezvr(j))
                                 Else
                                     xmlWriter1.WriteElementString("Time", "-=TimeIsOver=-")
                                 End If
@@ -954,13 +954,13 @@ ra2.PreviewMouseDown, ra3.PreviewMouseDown, ra4.PreviewMouseDown, ra5.PreviewMou
         Dim dcPoint() As String = {"point1", "point2", "point3", "point4", "point5", "point6", "point7", "point"}
         Dim dc As DataColumn
         For i = 0 To UBound(dcPoint)
-            dc = New DataColumn(dcPoint(i).ToString, Type.GetType("System.Single"))
+            dc = New DataColumn(dcPoint(i), Type.GetType("System.Single"))
             dt.Columns.Add(dc)
         Next
         Dim dcStrings() As String = {"vopros", "otvet2", "otvet3", "otvet4", "otvet5", "otvet6", "otvet7", "otvet1", "photo", "ownAnswer", _
         "videoaudio", "right", "description", "ownAnswer2", "ownAnswer3", "ownAnswer4"}
         For i = 0 To UBound(dcStrings)
-            dc = New DataColumn(dcStrings(i).ToString, Type.GetType("System.String"))
+            dc = New DataColumn(dcStrings(i), Type.GetType("System.String"))
             dt.Columns.Add(dc)
         Next
         ds.Clear()
@@ -1202,7 +1202,7 @@ ra2.PreviewMouseDown, ra3.PreviewMouseDown, ra4.PreviewMouseDown, ra5.PreviewMou
                 If passwordWnd.ShowDialog = False Then
                     Exit Sub
                 End If
-                If passwordWnd.txtPassword.Password.ToString <> testPass Then
+                If passwordWnd.txtPassword.Password <> testPass Then
                     MsgBox("Неверный пароль!")
                     Exit Sub
                 End If
