@@ -30,9 +30,8 @@ Public Class svText
             Dim oFile As StreamWriter = Nothing
             Dim tbl As DataTable
             Try
-                ' Code page 65001 is UTF-8. False means an existing file is overwritten, not
-                ' appended to.
-                oFile = New StreamWriter(path, False, System.Text.Encoding.GetEncoding(65001))
+                ' False means an existing file is overwritten, not appended to.
+                oFile = New StreamWriter(path, False, System.Text.Encoding.UTF8)
 
                 tbl = dss.Tables("test")
                 For Each row As DataRow In tbl.Rows

@@ -254,8 +254,8 @@ Public Class wndKluchik
 
         Dim ws As StreamWriter = Nothing
         Try
-            ' Code page 65001 is UTF-8, and False overwrites any existing file.
-            ws = New StreamWriter(saveFileName, False, Encoding.GetEncoding(65001))
+            ' False overwrites any existing file.
+            ws = New StreamWriter(saveFileName, False, Encoding.UTF8)
             Dim i As Integer
             For i = 0 To vopros.Length - 1
                 ws.WriteLine(vopros(i))

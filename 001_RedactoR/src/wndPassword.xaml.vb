@@ -32,7 +32,7 @@ Public Class wndPassword
     ''' </summary>
     Private Function IsTextAllowed(ByVal text As String) As Boolean
         For Each ch As Char In text.ToCharArray
-            If Not (Char.IsLetter(ch) Or ch = ChrW(8) Or IsNumeric(ch)) Then
+            If Not (Char.IsLetter(ch) Or ch = ControlChars.Back Or IsNumeric(ch)) Then
                 Return False
             End If
         Next
@@ -53,7 +53,7 @@ Public Class wndPassword
 
     Private Sub pwdPreviewTextInputHandler(ByVal sender As Object, ByVal e As TextCompositionEventArgs)
         For Each ch As Char In e.Text.ToCharArray
-            If Not (Char.IsLetter(ch) Or ch = ChrW(8) Or IsNumeric(ch)) Then
+            If Not (Char.IsLetter(ch) Or ch = ControlChars.Back Or IsNumeric(ch)) Then
                 ' One bad character blocks the whole input, not just that character.
                 e.Handled = True
             End If
