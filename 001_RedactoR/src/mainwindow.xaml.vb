@@ -922,11 +922,11 @@ exit2:
         Dim wwe As New wndWebSettings
         wwe.Owner = Me
         wwe.ShowDialog()
-        Dim res1 As Boolean = wwe.radioRainbowDgn.IsChecked
-        Dim res2 As Boolean = wwe.radioVotdelnom.IsChecked
+        Dim designhtml As Boolean = wwe.radioRainbowDgn.IsChecked
+        Dim vybor As Boolean = wwe.radioVotdelnom.IsChecked
         If Not (wwe.DialogResult = Not (True)) Then
             Dim svt As New svText
-            If svt.createWebTest(ds, res1, res2, CurDir & "\test.html") Then
+            If svt.createWebTest(ds, designhtml, vybor, CurDir & "\test.html") Then
                 showMsg(My.Resources.transl.webTestCreated & Environment.NewLine & My.Resources.transl.webTestCreated2)
             Else
                 showMsg(My.Resources.transl.SomeError)

@@ -123,14 +123,14 @@ Public Class svText
     End Function
 
     ''' <summary>
-    ''' Writes the quiz page to papka2 and returns True, or returns False on a rejected path or any
+    ''' Writes the quiz page to pagePath and returns True, or returns False on a rejected path or any
     ''' exception. When designhtml is True, the page uses coloured rows and buttons. When vybor is
     ''' True, a picture opens from a link in a popup instead of showing inline.
     ''' </summary>
-    Function createWebTest(ByVal dss As DataSet, ByVal designhtml As Boolean, ByVal vybor As Boolean, ByVal papka2 As String) As Boolean
+    Function createWebTest(ByVal dss As DataSet, ByVal designhtml As Boolean, ByVal vybor As Boolean, ByVal pagePath As String) As Boolean
 
         ' Rejects an empty path and the bare string "\test.html" before any file is created.
-        If papka2 = Nothing Or papka2 = "\test.html" Then
+        If pagePath = Nothing Or pagePath = "\test.html" Then
             Return False
         End If
 
@@ -139,7 +139,7 @@ Public Class svText
             ' The False argument writes no byte-order mark. The meta tag below declares UTF-8
             ' instead.
             Dim utf8 As New System.Text.UTF8Encoding(False) 'не хочет записывать без BOM
-            oFile = New StreamWriter(papka2, False, utf8)
+            oFile = New StreamWriter(pagePath, False, utf8)
             oFile.WriteLine("<!DOCTYPE HTML PUBLIC ""-//W3C//DTD HTML 4.01 Transitional//EN"" ""http://www.w3.org/TR/html4/loose.dtd"">")
             oFile.WriteLine("<html><head><title>ТесТ</title>")
             oFile.WriteLine("<meta http-equiv=""Content-Type"" content=""text/html; charset=UTF-8"">")
@@ -889,7 +889,7 @@ Public Class svText
 
             oFile.WriteLine("</body></html>")
 
-            ' Any exception, including failing to open papka2, returns False from the Catch below,
+            ' Any exception, including failing to open pagePath, returns False from the Catch below,
             ' which closes the file if it was opened.
             oFile.Close()
             dss.Dispose()
