@@ -174,7 +174,7 @@ exit2:
                 ds.ReadXml(XmlReader.Create(sr2, New XmlReaderSettings With {.DtdProcessing = DtdProcessing.Prohibit, .XmlResolver = Nothing}))
             Catch
                 If (Popitka > 3) Then
-                    MsgBox((My.Resources.transl.questionsfileincorrect), vbExclamation, "RedactoR")
+                    MsgBox(My.Resources.transl.questionsfileincorrect, vbExclamation, "RedactoR")
                     pokazatvopros()
                     Exit Sub
                 End If
@@ -260,7 +260,7 @@ exit2:
                         RenameColumnsBack()
                         myConnection.Close()
                         myConnection.Dispose()
-                        MsgBox((My.Resources.transl.fileNotlikeTest), MsgBoxStyle.Exclamation, My.Resources.transl.fileOpenError)
+                        MsgBox(My.Resources.transl.fileNotlikeTest, MsgBoxStyle.Exclamation, My.Resources.transl.fileOpenError)
                         Exit Sub
                     End Try
                 End If
@@ -268,7 +268,7 @@ exit2:
                 RenameColumnsBack()
                 myConnection.Close()
                 myConnection.Dispose()
-                MsgBox((My.Resources.transl.fileNotlikeTest), MsgBoxStyle.Exclamation, My.Resources.transl.fileOpenError)
+                MsgBox(My.Resources.transl.fileNotlikeTest, MsgBoxStyle.Exclamation, My.Resources.transl.fileOpenError)
                 Exit Sub
             End If
 
@@ -276,7 +276,7 @@ exit2:
             RenameColumnsBack()
             myConnection.Close()
             myConnection.Dispose()
-            MsgBox((My.Resources.transl.fileNotlikeTest), MsgBoxStyle.Exclamation, My.Resources.transl.fileOpenError)
+            MsgBox(My.Resources.transl.fileNotlikeTest, MsgBoxStyle.Exclamation, My.Resources.transl.fileOpenError)
             Exit Sub
         End Try
 
@@ -294,7 +294,7 @@ exit2:
             myConnection.Close()
             myConnection.Dispose()
             RenameColumnsBack()
-            MsgBox((My.Resources.transl.fileNotlikeTest), MsgBoxStyle.Exclamation, My.Resources.transl.fileOpenError)
+            MsgBox(My.Resources.transl.fileNotlikeTest, MsgBoxStyle.Exclamation, My.Resources.transl.fileOpenError)
             Exit Sub
         End If
         tables.Dispose()
@@ -304,7 +304,7 @@ exit2:
         Dim myOleDbDataAdapter As New OleDbDataAdapter(localCmd, myConnection)
         myOleDbDataAdapter.Fill(dt)
         If dt.Columns.IndexOf("вопрос") = -1 Then
-            MsgBox((My.Resources.transl.questionsfileincorrect), MsgBoxStyle.Exclamation, My.Resources.transl.fileNotlikeTest)
+            MsgBox(My.Resources.transl.questionsfileincorrect, MsgBoxStyle.Exclamation, My.Resources.transl.fileNotlikeTest)
             myOleDbDataAdapter.Dispose()
             myConnection.Close()
             myConnection.Dispose()
@@ -312,7 +312,7 @@ exit2:
             Exit Sub
         End If
         If dt.Columns.IndexOf("верный") = -1 Then
-            MsgBox((My.Resources.transl.questionsfileincorrect), MsgBoxStyle.Exclamation, My.Resources.transl.fileNotlikeTest)
+            MsgBox(My.Resources.transl.questionsfileincorrect, MsgBoxStyle.Exclamation, My.Resources.transl.fileNotlikeTest)
             myOleDbDataAdapter.Dispose()
             myConnection.Close()
             myConnection.Dispose()

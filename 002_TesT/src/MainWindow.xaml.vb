@@ -238,9 +238,9 @@ Partial Public Class MainWindow
 
             End Try
 
-            If sz = (700) Then
+            If sz = 700 Then
                 wndSet.radioLarge.IsChecked = True
-            ElseIf sz = (275) Then
+            ElseIf sz = 275 Then
                 wndSet.radioSmall.IsChecked = True
             Else
                 wndSet.radioMedium.IsChecked = True
