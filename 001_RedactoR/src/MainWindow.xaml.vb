@@ -234,7 +234,7 @@ exit2:
                 wp1.ShowDialog()
 
 
-                If wp1.DialogResult = Not (True) Then
+                If wp1.DialogResult = False Then
                     RenameColumnsBack()
                     Exit Sub
                 Else
@@ -678,7 +678,7 @@ exit2:
         wndDesc.Owner = Me
         wndDesc.txtDesc.Text = curRow("description").ToString
         wndDesc.ShowDialog()
-        If Not (wndDesc.DialogResult = Not (True)) Then
+        If Not (wndDesc.DialogResult = False) Then
             Try
                 curRow("description") = wndDesc.txtDesc.Text
             Catch
@@ -924,7 +924,7 @@ exit2:
         wwe.ShowDialog()
         Dim designhtml As Boolean = wwe.radioRainbowDgn.IsChecked
         Dim vybor As Boolean = wwe.radioVotdelnom.IsChecked
-        If Not (wwe.DialogResult = Not (True)) Then
+        If Not (wwe.DialogResult = False) Then
             Dim svt As New svText
             If svt.createWebTest(ds, designhtml, vybor, CurDir & "\test.html") Then
                 showMsg(My.Resources.transl.webTestCreated & Environment.NewLine & My.Resources.transl.webTestCreated2)
@@ -955,7 +955,7 @@ exit2:
         setp.Owner = Me
         setp.txtPassword.Text = parol
         setp.ShowDialog()
-        If Not (setp.DialogResult = Not (True)) Then
+        If Not (setp.DialogResult = False) Then
             Try
 
                 parol = setp.txtPassword.Text
@@ -978,7 +978,7 @@ exit2:
         wp1.Owner = Me
         wp1.ShowDialog()
 
-        If wp1.DialogResult = Not (True) Then
+        If wp1.DialogResult = False Then
 
             Return False
         Else
